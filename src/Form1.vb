@@ -49,7 +49,7 @@ Public Class Form1
 
         If wRtn <> 0 Then
             MsgBox("GetBoardNoByCardID Error!!Error Code:" & wRtn, , )
-
+            Exit Sub
         End If
 
         ' Card A writes 0xA and card B 0xB, so with DO wired to DI each card reads back its own
@@ -69,6 +69,7 @@ Public Class Form1
 
         If wRtn <> 0 Then
             MsgBox("GetBoardNoByCardID Error!!Error Code:" & wRtn, , )
+            Exit Sub
         End If
 
         wRtn = Ixud_WriteDO(wBoardNo_DA4U_B, CInt(tbxBPort.Text), &HB)

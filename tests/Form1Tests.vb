@@ -38,6 +38,26 @@ Public Class Form1Tests
         Assert.Equal("0", Find("BoardNo2").Text)
     End Sub
 
+    <Theory>
+    <InlineData("btnActive", "tbxCardIDA", "tbxAVal", "BoardNo1")>
+    <InlineData("Button1", "tbxCardIDB", "tbxBVal", "BoardNo2")>
+    Public Sub UnknownCardIDBringsAnErrorBoxAndDrivesNoBoard(button As String, cardID As String, value As String, boardNo As String)
+        Find(cardID).Text = "5"
+        Dim boxes As Integer = 0
+        Dim closer As New Timer With {.Interval = 100}
+        AddHandler closer.Tick, Sub()
+                                    For Each box As Form In Application.OpenForms
+                                        If box IsNot form Then boxes += 1 : box.Close() : Exit For
+                                    Next
+                                End Sub
+        closer.Start()
+        CType(Find(button), Button).PerformClick()
+        closer.Dispose()
+        Assert.Equal(1, boxes)
+        Assert.Equal("0", Find(value).Text)
+        Assert.Equal("", Find(boardNo).Text)
+    End Sub
+
     <Fact>
     Public Sub ExitClosesTheWindow()
         CType(Find("btnExit"), Button).PerformClick()
