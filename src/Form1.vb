@@ -56,6 +56,10 @@ Public Class Form1
         ' value whatever board number the driver gave it.
         wRtn = Ixud_WriteDO(wBoardNo_DA4U_A, CInt(tbxAPort.Text), &HA)
         wRtn = Ixud_ReadDI(wBoardNo_DA4U_A, CInt(tbxAPort.Text), wGetVal)
+        If wRtn <> 0 Then
+            MsgBox("ReadDI Error!!Error Code:" & wRtn, , )
+            Exit Sub
+        End If
         tbxAVal.Text = Hex(wGetVal)
 
         BoardNo1.Text = wBoardNo_DA4U_A
@@ -74,6 +78,10 @@ Public Class Form1
 
         wRtn = Ixud_WriteDO(wBoardNo_DA4U_B, CInt(tbxBPort.Text), &HB)
         wRtn = Ixud_ReadDI(wBoardNo_DA4U_B, CInt(tbxBPort.Text), wGetVal)
+        If wRtn <> 0 Then
+            MsgBox("ReadDI Error!!Error Code:" & wRtn, , )
+            Exit Sub
+        End If
         tbxBVal.Text = Hex(wGetVal)
 
         BoardNo2.Text = wBoardNo_DA4U_B
