@@ -33,14 +33,14 @@ Public Class Form1
         End If
 
     End Sub
-    Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnExit.Click
+    Private Sub btnExit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnExit.Click
 
         wRtn = Ixud_DriverClose()
 
         Me.Close()
 
     End Sub
-    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnActive.Click
+    Private Sub btnActive_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnActive.Click
         Dim wGetVal As Long
 
         ' CInt throws if the card ID or port box holds non-numeric text.
@@ -65,7 +65,7 @@ Public Class Form1
         BoardNo1.Text = wBoardNo_DA4U_A
     End Sub
 
-    Private Sub Button1_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
+    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
 
         Dim wGetVal As Long
 
